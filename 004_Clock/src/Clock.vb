@@ -158,7 +158,7 @@ Friend Class Tile
         Caption = System.DateTime.Now.ToString("HH:mm:ss")
     End Sub
     Public Overrides Sub ShowFlyout()
-        FlyoutContent = New Flyout
+        FlyoutContent = Content.GetFlyout()
         MyBase.ShowFlyout()
     End Sub
     Public Overrides Sub ShowOptions()
