@@ -39,23 +39,23 @@ namespace BuddyListTile
             switch (contact.Status)
             {
                 case MISTATUS.MISTATUS_ONLINE:
-                    statusImage.Source = new BitmapImage(new Uri("online.png", UriKind.Relative));
+                    statusImage.Source = new BitmapImage(new Uri("/BuddyListTile;component/online.png", UriKind.Relative));
                     break;
                 case MISTATUS.MISTATUS_OFFLINE:
-                    statusImage.Source = new BitmapImage(new Uri("offline.png", UriKind.Relative));
+                    statusImage.Source = new BitmapImage(new Uri("/BuddyListTile;component/offline.png", UriKind.Relative));
                     break;
                 case MISTATUS.MISTATUS_AWAY:
                 case MISTATUS.MISTATUS_BE_RIGHT_BACK:
                 case MISTATUS.MISTATUS_IDLE:
                 case MISTATUS.MISTATUS_OUT_TO_LUNCH:
-                    statusImage.Source = new BitmapImage(new Uri("away.png", UriKind.Relative));
+                    statusImage.Source = new BitmapImage(new Uri("/BuddyListTile;component/away.png", UriKind.Relative));
                     break;
                 case MISTATUS.MISTATUS_BUSY:
                 case MISTATUS.MISTATUS_ON_THE_PHONE:
-                    statusImage.Source = new BitmapImage(new Uri("busy.png", UriKind.Relative));
+                    statusImage.Source = new BitmapImage(new Uri("/BuddyListTile;component/busy.png", UriKind.Relative));
                     break;
                 default:
-                    statusImage.Source = new BitmapImage(new Uri("offline.png", UriKind.Relative));
+                    statusImage.Source = new BitmapImage(new Uri("/BuddyListTile;component/offline.png", UriKind.Relative));
                     break;
             }
             nameTextBlock.Text = contact.FriendlyName;

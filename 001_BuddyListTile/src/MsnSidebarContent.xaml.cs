@@ -48,7 +48,8 @@ namespace BuddyListTile
 		{
         }
         /// <summary>
-        /// Rebuilds the whole list each pass. When offline, the sign-in link replaces the list.
+        /// Rebuilds the whole list each pass. When offline, the sign-in link replaces the list, and when
+        /// signed in with no contacts, the "Open Messenger" link.
         /// Every contact then gets a fresh control with its own double-click handler.
         /// </summary>
         private void Refresh()
@@ -73,6 +74,17 @@ namespace BuddyListTile
                 item.MouseDoubleClick += OnContactDoubleClick;
                 this.body.Children.Add(item);                
             }
+
+            // Signed in with no contacts, the "Open Messenger" link replaces the empty list.
+            if (this.msn.MyStatus != MISTATUS.MISTATUS_OFFLINE && this.body.Children.Count == 0)
+            {
+                this.noContactsGrid.Visibility = Visibility.Visible;
+                this.body.Visibility = Visibility.Collapsed;
+            }
+            else
+            {
+                this.noContactsGrid.Visibility = Visibility.Collapsed;
+            }
         }
 		private void OnContactDoubleClick(object sender, MouseButtonEventArgs e)
 		{
@@ -91,7 +103,8 @@ namespace BuddyListTile
         }
         private void OnOpenWlmButtonClick(object sender, MouseButtonEventArgs e) 
         { 
-        
+            IMessengerWindow window = this.msn.Window as IMessengerWindow;
+            window.Show();
         }
 	}
 }
