@@ -136,6 +136,17 @@ Partial Public Class SidebarContent
     End Sub
 
     ''' <summary>
+    ''' Re-reads the windows that would appear on the taskbar into a new Openwindows list at each
+    ''' tick, so PumpAllTo always finds the current ones.
+    ''' </summary>
+    Private Sub Tikie(ByVal sender As Object, ByVal e As EventArgs)
+
+        TaskManagement.Openwindows = New Collection(Of IntPtr)()
+        Taskmanagement.EnumWindows(AddressOf TaskManagement.fEnumWindowsCallBack, 0)
+
+    End Sub
+
+    ''' <summary>
     ''' Replaces the target list with a new WindowInformation for every handle in Openwindows.
     ''' Entries already in the list are dropped, not merged.
     ''' </summary>
