@@ -30,7 +30,7 @@ namespace SidebarHost
             DockPanel.SetDock(buttons, Dock.Bottom);
             DockPanel panel = new DockPanel();
             panel.Children.Add(buttons);
-            Window window = new Window { SizeToContent = SizeToContent.WidthAndHeight, Content = panel };
+            Window window = new Window { SizeToContent = SizeToContent.WidthAndHeight, Content = panel, WindowStyle = WindowStyle.ToolWindow };
 
             TileLib.BaseTile tileLibTile = tile as TileLib.BaseTile;
             if (tileLibTile != null)
@@ -59,13 +59,26 @@ namespace SidebarHost
                 if (sidebarTile.FlyoutContent != null)
                     AddButton(buttons, "Flyout", () =>
                     {
-                        Window flyout = new Window { SizeToContent = SizeToContent.WidthAndHeight, Content = sidebarTile.FlyoutContent };
+                        FrameworkElement content = sidebarTile.FlyoutContent;
+                        // A control already shown has its window brought forward, not a second one.
+                        Window shown = content.Parent as Window;
+                        if (shown != null)
+                        {
+                            shown.Activate();
+                            return;
+                        }
+                        Window flyout = new Window { SizeToContent = SizeToContent.WidthAndHeight, Content = content, WindowStyle = WindowStyle.ToolWindow };
                         // Releases the content, so the same control can be shown again.
                         flyout.Closed += delegate { flyout.Content = null; };
                         flyout.Show();
                     });
-                if (sidebarTile.ConfigurationWindow != null)
+                // A tile may make a new window at each read, so the one read for this test is closed.
+                Window configuration = sidebarTile.ConfigurationWindow;
+                if (configuration != null)
+                {
+                    configuration.Close();
                     AddButton(buttons, "Options", () => sidebarTile.ConfigurationWindow.Show());
+                }
             }
             window.Show();
         }

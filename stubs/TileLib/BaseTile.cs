@@ -65,7 +65,15 @@ namespace TileLib
         {
             if (content == null)
                 return;
+            // A control already shown has its window brought forward, not a second one.
+            Window shown = content.Parent as Window;
+            if (shown != null)
+            {
+                shown.Activate();
+                return;
+            }
             Window window = new Window();
+            window.WindowStyle = WindowStyle.ToolWindow;
             window.Title = Caption;
             window.SizeToContent = SizeToContent.WidthAndHeight;
             window.Content = content;

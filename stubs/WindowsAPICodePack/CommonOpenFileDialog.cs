@@ -1,5 +1,5 @@
 // Stand-in for the common file dialog of the Windows API Code Pack (tile 009), which no registry
-// serves here. It holds only what the tile calls and hands on to the Windows Forms dialogs.
+// serves here. It holds only what the tile calls and hands on to the Windows Forms folder dialog.
 using System.Windows.Forms;
 
 namespace Microsoft.WindowsAPICodePack.Dialogs
@@ -17,31 +17,18 @@ namespace Microsoft.WindowsAPICodePack.Dialogs
         public string InitialDirectory { get; set; }
 
         /// <summary>
-        /// The chosen file, or in folder-picker mode the chosen folder.
+        /// The chosen folder: the tile always sets IsFolderPicker.
         /// </summary>
         public string FileName { get; set; }
 
         public CommonFileDialogResult ShowDialog()
         {
-            if (IsFolderPicker)
+            using (FolderBrowserDialog dialog = new FolderBrowserDialog())
             {
-                using (FolderBrowserDialog dialog = new FolderBrowserDialog())
-                {
-                    dialog.SelectedPath = InitialDirectory;
-                    if (dialog.ShowDialog() != DialogResult.OK)
-                        return CommonFileDialogResult.Cancel;
-                    FileName = dialog.SelectedPath;
-                }
-            }
-            else
-            {
-                using (OpenFileDialog dialog = new OpenFileDialog())
-                {
-                    dialog.InitialDirectory = InitialDirectory;
-                    if (dialog.ShowDialog() != DialogResult.OK)
-                        return CommonFileDialogResult.Cancel;
-                    FileName = dialog.FileName;
-                }
+                dialog.SelectedPath = InitialDirectory;
+                if (dialog.ShowDialog() != DialogResult.OK)
+                    return CommonFileDialogResult.Cancel;
+                FileName = dialog.SelectedPath;
             }
             return CommonFileDialogResult.Ok;
         }
