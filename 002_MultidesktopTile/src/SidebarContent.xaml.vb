@@ -221,6 +221,9 @@ Partial Public Class SidebarContent
         Desktop.Item(TargetDesk).Add(Window)
         Desktop.Item(SourceDesk).Remove(Window)
 
+        ' ChooseDesktop re-reads the current desktop from Openwindows, which still holds a visible
+        ' window being sent away.
+        If TargetDesk <> Current Then TaskManagement.Openwindows.Remove(Window.hWnd)
         ChooseDesktop(Current)
 
         Update()
