@@ -38,6 +38,9 @@ namespace Twitter {
                 // Overrides the default set in Twitter.Load, which has to run first.
                 Content.timer.Interval = TimeSpan.FromSeconds((int)b);
             } catch (Exception e) { System.Windows.MessageBox.Show(e.Message); }
+            // The options boxes hold the values in effect from here on, for Unload to save.
+            Content.options.UpdateTimeTextBox.Text = Content.timer.Interval.TotalSeconds.ToString();
+            Content.options.TweetsCountTextBox.Text = Content.tweetsCount.ToString();
             return Content;
         }
 

@@ -57,12 +57,14 @@ namespace Twitter {
         void options_Unloaded(object sender, RoutedEventArgs e) {
 
             int a;
-            // Values are read back when the panel closes. Stop then Start restarts the countdown,
-            // so the new interval counts from now.
+            // Values are read back when the panel closes. A running timer is restarted, so the new
+            // interval counts from now; before sign-in it stays stopped.
             if (Int32.TryParse(options.UpdateTimeTextBox.Text, out a)) {
                 timer.Interval = TimeSpan.FromSeconds((double)a);
-                timer.Stop();
-                timer.Start();
+                if (timer.IsEnabled) {
+                    timer.Stop();
+                    timer.Start();
+                }
             } else {
                 MessageBox.Show("Interval must be integer!");
                 // On bad input the box is restored to the current value, because Tile.Unload later
