@@ -222,8 +222,12 @@ Partial Public Class SidebarContent
         Desktop.Item(SourceDesk).Remove(Window)
 
         ' ChooseDesktop re-reads the current desktop from Openwindows, which still holds a visible
-        ' window being sent away.
-        If TargetDesk <> Current Then TaskManagement.Openwindows.Remove(Window.hWnd)
+        ' window being sent away and does not yet hold a hidden one arriving.
+        If TargetDesk <> Current Then
+            TaskManagement.Openwindows.Remove(Window.hWnd)
+        ElseIf SourceDesk <> Current Then
+            TaskManagement.Openwindows.Add(Window.hWnd)
+        End If
         ChooseDesktop(Current)
 
         Update()

@@ -11,8 +11,8 @@ Public Class Taskmanagement
 
         Hide = 0
         ShowNormal = 1
-        ShowMinimized = 1
-        ShowMaximized = 2
+        ShowMinimized = 2
+        ShowMaximized = 3
         Maximize = 3
         ShowNormalNoActivate = 4
         Show = 5
@@ -84,7 +84,7 @@ Public Class Taskmanagement
     Public Declare Function IsIconic Lib "user32" (ByVal hwnd As Integer) As Integer
     Public Declare Function IsWindowVisible Lib "user32" (ByVal hwnd As Integer) As Integer
 
-    Public Openwindows As Collection(Of IntPtr)
+    Public Openwindows As New Collection(Of IntPtr)
 
     ''' <summary>
     ''' Keeps only windows that would appear on the taskbar. They must be visible, have no parent

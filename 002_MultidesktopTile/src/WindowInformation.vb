@@ -16,13 +16,18 @@ Public Class WindowInformation
         Dim hTaskID As Long
 
         Taskmanagement.GetWindowThreadProcessId(vhWnd, hTaskID)
-        ' Throws if the process has already exited. MainModule below can also throw for processes
-        ' that cannot be inspected.
-        Dim Task As Process = Process.GetProcessById(hTaskID)
+        ' A process that has already exited, or whose main module cannot be inspected, leaves the
+        ' name or the icon empty; the window is still listed, so it can be shown and hidden.
+        Try
+            Dim Task As Process = Process.GetProcessById(hTaskID)
 
-        ProcessName = Task.ProcessName
+            ProcessName = Task.ProcessName
 
-        Icon = ToImageSource(Task.MainModule.FileName)
+            Icon = ToImageSource(Task.MainModule.FileName)
+        Catch ex As ArgumentException
+        Catch ex As InvalidOperationException
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
 
     End Sub
 
@@ -35,6 +40,8 @@ Public Class WindowInformation
 
         Dim mStream As New MemoryStream()
         abitmap.Save(mStream, System.Drawing.Imaging.ImageFormat.Png)
+        abitmap.Dispose()
+        TheIcon.Dispose()
         ' Rewound so the decoder reads the PNG from the start.
         mStream.Seek(0, SeekOrigin.Begin)
 
