@@ -176,11 +176,12 @@ Public Class Main
         End Try
     End Sub
     Private Sub bPlus_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bPlus.MouseLeftButtonDown
-        If TextBox1.Text <> Nothing Then
+        If IsNumeric(TextBox1.Text) Then
             ' Any pending operator is evaluated first, so 2 + 3 * shows 5 and keeps 5 as the new
-            ' left operand.
+            ' left operand. A message in the display, such as after 5 / 0, is never taken as one.
             If Operation Then
                 bEquals_MouseLeftButtonDown(Nothing, Nothing)
+                If Not IsNumeric(TextBox1.Text) Then Exit Sub
             End If
             a = TextBox1.Text
             StartNew = 1
@@ -188,9 +189,10 @@ Public Class Main
         End If
     End Sub
     Private Sub bMin_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bMin.MouseLeftButtonDown
-        If TextBox1.Text <> Nothing Then
+        If IsNumeric(TextBox1.Text) Then
             If Operation Then
                 bEquals_MouseLeftButtonDown(Nothing, Nothing)
+                If Not IsNumeric(TextBox1.Text) Then Exit Sub
             End If
             a = TextBox1.Text
             StartNew = 1
@@ -198,9 +200,10 @@ Public Class Main
         End If
     End Sub
     Private Sub bMult_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bMult.MouseLeftButtonDown
-        If TextBox1.Text <> Nothing Then
+        If IsNumeric(TextBox1.Text) Then
             If Operation Then
                 bEquals_MouseLeftButtonDown(Nothing, Nothing)
+                If Not IsNumeric(TextBox1.Text) Then Exit Sub
             End If
             a = TextBox1.Text
             StartNew = 1
@@ -208,9 +211,10 @@ Public Class Main
         End If
     End Sub
     Private Sub bDiv_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bDiv.MouseLeftButtonDown
-        If TextBox1.Text <> Nothing Then
+        If IsNumeric(TextBox1.Text) Then
             If Operation Then
                 bEquals_MouseLeftButtonDown(Nothing, Nothing)
+                If Not IsNumeric(TextBox1.Text) Then Exit Sub
             End If
             a = TextBox1.Text
             StartNew = 1
@@ -259,7 +263,7 @@ Public Class Main
         End Select
     End Sub
     Private Sub bSqrt_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bSqrt.MouseLeftButtonDown
-        If TextBox1.Text <> Nothing Then
+        If IsNumeric(TextBox1.Text) Then
             ' A negative input shows a message. StartNew is set on both branches, so the next
             ' digit starts a new number.
             If CDbl(TextBox1.Text) >= 0 Then
@@ -272,10 +276,12 @@ Public Class Main
     End Sub
     Private Sub bPerc_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bPerc.MouseLeftButtonDown
         ' Works on the display only and ignores the pending operand: 50 becomes 0,5.
+        If Not IsNumeric(TextBox1.Text) Then Exit Sub
         TextBox1.Text = CDbl(TextBox1.Text) / 100
     End Sub
     Private Sub bDivX_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bDivX.MouseLeftButtonDown
-        If Val(TextBox1.Text) Then
+        ' Parsed with the current culture, like the display's comma: 0,5 gives 2.
+        If IsNumeric(TextBox1.Text) AndAlso CDbl(TextBox1.Text) <> 0 Then
             TextBox1.Text = CDbl(1 / CDbl(TextBox1.Text))
         Else
             TextBox1.Text = "Деление на нуль невозможно"
@@ -283,6 +289,7 @@ Public Class Main
     End Sub
     Private Sub bPlusMinus_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bPlusMinus.MouseLeftButtonDown
         ' Zero and negative values take the Abs branch: -3 becomes 3, and 0 stays 0.
+        If Not IsNumeric(TextBox1.Text) Then Exit Sub
         If CDbl(TextBox1.Text) > 0 Then
             TextBox1.Text = -CDbl(TextBox1.Text)
         Else
@@ -290,8 +297,12 @@ Public Class Main
         End If
     End Sub
     Private Sub bDot_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bDot.MouseLeftButtonDown
-        ' Only one comma is added per number. The separator is always a comma, while the
-        ' conversions here parse with the current culture.
+        ' Only one comma is added per number, and a new number starts as 0,. The separator is
+        ' always a comma, while the conversions here parse with the current culture.
+        If StartNew = 1 Then
+            TextBox1.Text = "0"
+            StartNew = 0
+        End If
         If InStr(TextBox1.Text, ",") = 0 Then
             TextBox1.Text = TextBox1.Text & ","
         End If
