@@ -36,4 +36,13 @@ Public Class Main
         Ind3.Locked = Keyboard.IsKeyToggled(Key.Scroll)
     End Sub
 
+    ' The timer runs only while the tile is on screen, so a removed tile is not kept ticking.
+    Private Sub Main_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+        Timer.Start()
+    End Sub
+
+    Private Sub Main_Unloaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
+        Timer.Stop()
+    End Sub
+
 End Class
