@@ -257,6 +257,8 @@ namespace SearchTile
 
 
                 BitmapSource bs = System.Windows.Interop.Imaging.CreateBitmapSourceFromHIcon(i.hIcon, new Int32Rect(0, 0, imageSize, imageSize), BitmapSizeOptions.FromWidthAndHeight(imageSize, imageSize));
+                // The bitmap holds a copy, so the icon handle that SHGetFileInfo made is released.
+                DestroyIcon(i.hIcon);
                 icon.Source = bs;
 
                 this.Height = 18;
@@ -272,6 +274,9 @@ namespace SearchTile
             uint cbFileInfo,//The size, in bytes, of the SHFILEINFO structure pointed to by the psfi parameter.
             uint uFlags //The flags that specify the file information to retrieve.
             );
+
+            [DllImport("user32.dll")]
+            private static extern bool DestroyIcon(IntPtr hIcon);
 
             //This structure receives the file information from SHGetFileInfo; 
             //the fixed-size string buffers need the marshalAs attribute
