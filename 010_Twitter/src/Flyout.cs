@@ -13,8 +13,11 @@ namespace Twitter {
 
         private void Input_KeyDown(object sender, KeyEventArgs e) {
             if (e.Key == Key.Enter && !string.IsNullOrEmpty(Input.Text)) {
-                t.Status.Update(Input.Text);
-                Input.Text = "";
+                // A failed post keeps its text and shows why, instead of ending the host.
+                try {
+                    t.Status.Update(Input.Text);
+                    Input.Text = "";
+                } catch (System.Exception ex) { System.Windows.MessageBox.Show(ex.Message); }
             }
         }
     }

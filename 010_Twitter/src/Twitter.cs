@@ -57,25 +57,26 @@ namespace Twitter {
         void options_Unloaded(object sender, RoutedEventArgs e) {
 
             int a;
-            // Values are read back when the panel closes. A running timer is restarted, so the new
-            // interval counts from now; before sign-in it stays stopped.
-            if (Int32.TryParse(options.UpdateTimeTextBox.Text, out a)) {
+            // Values are read back when the panel closes; like the saved settings, they must be
+            // above zero. A running timer is restarted, so the new interval counts from now; before
+            // sign-in it stays stopped.
+            if (Int32.TryParse(options.UpdateTimeTextBox.Text, out a) && a > 0) {
                 timer.Interval = TimeSpan.FromSeconds((double)a);
                 if (timer.IsEnabled) {
                     timer.Stop();
                     timer.Start();
                 }
             } else {
-                MessageBox.Show("Interval must be integer!");
+                MessageBox.Show("Interval must be a positive integer!");
                 // On bad input the box is restored to the current value, because Tile.Unload later
                 // converts this text with Convert.ToInt32.
                 options.UpdateTimeTextBox.Text = timer.Interval.TotalSeconds.ToString();
             }
 
-            if (Int32.TryParse(options.TweetsCountTextBox.Text, out a)) {
+            if (Int32.TryParse(options.TweetsCountTextBox.Text, out a) && a > 0) {
                 tweetsCount = a;
             } else {
-                MessageBox.Show("Tweets count must be integer!");
+                MessageBox.Show("Tweets count must be a positive integer!");
                 options.TweetsCountTextBox.Text = tweetsCount.ToString();
             }
         }
@@ -133,7 +134,7 @@ namespace Twitter {
             t = new Twitterizer.Framework.Twitter(UserNameTextBox.Text, PasswordBox.Password);
 
             // The fade starts at once while posts load in the background. On failure the catch
-            // shows the panel again and resets its opacity.
+            // stops the fade and the timer, so no refresh runs, and shows the panel again.
             Storyboard sb = (Storyboard)TryFindResource("LoginAnim");
             sb.Begin();
 
@@ -157,13 +158,13 @@ namespace Twitter {
                                 if (status.Text.Contains("http://")) {
                                     string[] words = status.Text.Split(' ');
                                     foreach (string word in words) {
-                                        if (word.StartsWith("http://")) {
+                                        if (word.StartsWith("http://") && Uri.TryCreate(word, UriKind.Absolute, out Uri uri)) {
                                             Hyperlink h = new Hyperlink();
                                             h.Foreground = System.Windows.Media.Brushes.LightBlue;
 
                                             h.Inlines.Add(word);
                                             h.RequestNavigate += new System.Windows.Navigation.RequestNavigateEventHandler(h_RequestNavigate);
-                                            h.NavigateUri = new Uri(word);
+                                            h.NavigateUri = uri;
                                             i.Text.Inlines.Add(h);
                                         } else
                                             i.Text.Inlines.Add(word);
@@ -178,6 +179,8 @@ namespace Twitter {
                     }
                 } catch (Exception e) { 
                     LoginPanel.Dispatcher.BeginInvoke(new Action(delegate() {
+                        sb.Stop();
+                        timer.Stop();
                         LoginPanel.Visibility = Visibility.Visible;
                         LoginPanel.Opacity = 1;
                     }));
@@ -236,13 +239,13 @@ namespace Twitter {
                                 if (statuses[i].Text.Contains("http://")) {
                                     string[] words = statuses[i].Text.Split(' ');
                                     foreach (string word in words) {
-                                        if (word.StartsWith("http://")) {
+                                        if (word.StartsWith("http://") && Uri.TryCreate(word, UriKind.Absolute, out Uri uri)) {
                                             Hyperlink h = new Hyperlink();
                                             h.Foreground = System.Windows.Media.Brushes.LightBlue;
 
                                             h.Inlines.Add(word);
                                             h.RequestNavigate += new System.Windows.Navigation.RequestNavigateEventHandler(h_RequestNavigate);
-                                            h.NavigateUri = new Uri(word);
+                                            h.NavigateUri = uri;
                                             it.Text.Inlines.Add(h);
                                         } else
                                             it.Text.Inlines.Add(word);
