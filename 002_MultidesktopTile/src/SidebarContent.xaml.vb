@@ -34,10 +34,10 @@ Partial Public Class SidebarContent
         l4.Visibility = Windows.Visibility.Hidden
 
         's' Selctie
-        s1.Visibility = Visibility.Visible
-        s2.Visibility = Visibility.Hidden
-        s3.Visibility = Visibility.Hidden
-        s4.Visibility = Visibility.Hidden
+        s1.Visibility = Windows.Visibility.Visible
+        s2.Visibility = Windows.Visibility.Hidden
+        s3.Visibility = Windows.Visibility.Hidden
+        s4.Visibility = Windows.Visibility.Hidden
 
         ChooseDesktop(0)
 
@@ -58,10 +58,10 @@ Partial Public Class SidebarContent
         l4.Visibility = Windows.Visibility.Hidden
 
         's' Selctie
-        s1.Visibility = Visibility.Hidden
-        s2.Visibility = Visibility.Visible
-        s3.Visibility = Visibility.Hidden
-        s4.Visibility = Visibility.Hidden
+        s1.Visibility = Windows.Visibility.Hidden
+        s2.Visibility = Windows.Visibility.Visible
+        s3.Visibility = Windows.Visibility.Hidden
+        s4.Visibility = Windows.Visibility.Hidden
 
         ChooseDesktop(1)
 
@@ -82,10 +82,10 @@ Partial Public Class SidebarContent
         l4.Visibility = Windows.Visibility.Hidden
 
         's' Selctie
-        s1.Visibility = Visibility.Hidden
-        s2.Visibility = Visibility.Hidden
-        s3.Visibility = Visibility.Visible
-        s4.Visibility = Visibility.Hidden
+        s1.Visibility = Windows.Visibility.Hidden
+        s2.Visibility = Windows.Visibility.Hidden
+        s3.Visibility = Windows.Visibility.Visible
+        s4.Visibility = Windows.Visibility.Hidden
 
         ChooseDesktop(2)
 
@@ -106,10 +106,10 @@ Partial Public Class SidebarContent
         l4.Visibility = Windows.Visibility.Visible
 
         's' Selctie
-        s1.Visibility = Visibility.Hidden
-        s2.Visibility = Visibility.Hidden
-        s3.Visibility = Visibility.Hidden
-        s4.Visibility = Visibility.Visible
+        s1.Visibility = Windows.Visibility.Hidden
+        s2.Visibility = Windows.Visibility.Hidden
+        s3.Visibility = Windows.Visibility.Hidden
+        s4.Visibility = Windows.Visibility.Visible
 
         ChooseDesktop(3)
 
@@ -131,7 +131,7 @@ Partial Public Class SidebarContent
 
         ' Windows Forms timer ticks arrive through the message loop, so the handler is attached
         ' before the first tick even though the timer is already enabled.
-        AddHandler Time.Tick, AddressOf Tikie
+        AddHandler Time.Tick, AddressOf Time_Tick
 
     End Sub
 
@@ -139,7 +139,7 @@ Partial Public Class SidebarContent
     ''' Re-reads the windows that would appear on the taskbar into a new Openwindows list at each
     ''' tick, so PumpAllTo always finds the current ones.
     ''' </summary>
-    Private Sub Tikie(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Time_Tick(ByVal sender As Object, ByVal e As EventArgs)
 
         TaskManagement.Openwindows = New Collection(Of IntPtr)()
         Taskmanagement.EnumWindows(AddressOf TaskManagement.fEnumWindowsCallBack, 0)
@@ -192,15 +192,15 @@ Partial Public Class SidebarContent
         ' captured.
         PumpAllTo(Desktop.Item(Current))
 
-        For Plus = 0 To 3
+        For Index = 0 To 3
 
-            If Plus = WhichOne Then
+            If Index = WhichOne Then
 
-                ShowDesktop(Desktop.Item(Plus))
+                ShowDesktop(Desktop.Item(Index))
 
             Else
 
-                HideDesktop(Desktop.Item(Plus))
+                HideDesktop(Desktop.Item(Index))
 
             End If
 
@@ -256,13 +256,13 @@ Partial Public Class SidebarContent
         Pane.Add(StackDesktop3)
         Pane.Add(StackDesktop4)
 
-        For Bla = 0 To 3
+        For Index = 0 To 3
 
-            Pane.Item(Bla).Children.Clear()
+            Pane.Item(Index).Children.Clear()
 
-            For Each Window In Desktop.Item(Bla)
+            For Each Window In Desktop.Item(Index)
 
-                Pane.Item(Bla).Children.Add(New Dragbutton(Window, Me, Bla))
+                Pane.Item(Index).Children.Add(New Dragbutton(Window, Me, Index))
 
             Next
 

@@ -55,15 +55,14 @@ Public Class WindowInformation
 
     Public Sub Show()
 
-        ' 5 shows the window.
-        Taskmanagement.ShowWindow(hWnd, 5)
+        Taskmanagement.ShowWindow(hWnd, Taskmanagement.WindowShowStyle.Show)
 
     End Sub
 
     Public Sub Hide()
 
-        ' 0 hides the window without closing it.
-        Taskmanagement.ShowWindow(hWnd, 0)
+        ' Hides the window without closing it.
+        Taskmanagement.ShowWindow(hWnd, Taskmanagement.WindowShowStyle.Hide)
 
     End Sub
 
