@@ -234,17 +234,17 @@ Public Class Main
             ' WPF numbers D0 to D9 as 34 to 43, so D7 (41) gives |34 - 41| = 7.
             Case Key.D0 To Key.D9
                 If StartNew <> 1 Then
-                    TextBox1.Text = TextBox1.Text & Math.Abs(34 - CInt(e.Key))
+                    TextBox1.Text = TextBox1.Text & Math.Abs(Key.D0 - CInt(e.Key))
                 Else
-                    TextBox1.Text = Math.Abs(34 - CInt(e.Key))
+                    TextBox1.Text = Math.Abs(Key.D0 - CInt(e.Key))
                     StartNew = 0
                 End If
             ' NumPad0 to NumPad9 are 74 to 83, so NumPad4 (78) gives |74 - 78| = 4.
             Case Key.NumPad0 To Key.NumPad9
                 If StartNew <> 1 Then
-                    TextBox1.Text = TextBox1.Text & Math.Abs(74 - CInt(e.Key))
+                    TextBox1.Text = TextBox1.Text & Math.Abs(Key.NumPad0 - CInt(e.Key))
                 Else
-                    TextBox1.Text = Math.Abs(74 - CInt(e.Key))
+                    TextBox1.Text = Math.Abs(Key.NumPad0 - CInt(e.Key))
                     StartNew = 0
                 End If
             Case Key.Add
@@ -282,7 +282,7 @@ Public Class Main
     Private Sub bDivX_MouseLeftButtonDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles bDivX.MouseLeftButtonDown
         ' Parsed with the current culture, like the display's comma: 0,5 gives 2.
         If IsNumeric(TextBox1.Text) AndAlso CDbl(TextBox1.Text) <> 0 Then
-            TextBox1.Text = CDbl(1 / CDbl(TextBox1.Text))
+            TextBox1.Text = 1 / CDbl(TextBox1.Text)
         Else
             TextBox1.Text = "Деление на нуль невозможно"
         End If
