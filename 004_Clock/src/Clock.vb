@@ -42,7 +42,7 @@ Class Clock
                 ts = LineInput(1)
                 'Если в строке нет знака равно, то... пропускаем.
                 If InStr(ts, "=") - 1 > 0 Then
-                    If CStr(Left(ts, InStr(ts, "=") - 1)) = "Skin" Then
+                    If Left(ts, InStr(ts, "=") - 1) = "Skin" Then
                         ' Takes the text after the last "=", so "Skin=a=b" gives "b"; the key test
                         ' above uses the first "=".
                         Skin = Right(ts, ts.Length - InStrRev(ts, "="))
@@ -75,12 +75,12 @@ Class Clock
             End If
         End If
         ' Each second and each minute is 6 degrees, so 60 of them make a full 360.
-        S.Angle = CInt(System.DateTime.Now.Second) * 6
-        M.Angle = CInt(System.DateTime.Now.Minute) * 6
+        S.Angle = System.DateTime.Now.Second * 6
+        M.Angle = System.DateTime.Now.Minute * 6
         ' Each hour is 30 degrees and each minute adds 0.5, so 14:30 gives 420 + 15 = 435, drawn
         ' the same as 75.
-        H.Angle = CInt(System.DateTime.Now.Hour) * 30 + CInt(System.DateTime.Now.Minute) * 0.5
-        Grid.ToolTip = CStr(System.DateTime.Now.ToLongDateString) + " " + CStr(System.DateTime.Now.ToString("dddd"))
+        H.Angle = System.DateTime.Now.Hour * 30 + System.DateTime.Now.Minute * 0.5
+        Grid.ToolTip = System.DateTime.Now.ToLongDateString + " " + System.DateTime.Now.ToString("dddd")
         Timer = New System.Windows.Threading.DispatcherTimer()
         Timer.Interval = TimeSpan.FromSeconds(1D)
         Timer.Start()
@@ -109,9 +109,9 @@ Class Clock
         RaiseEvent Tick()
         ' Angles are recomputed from the clock each tick, not stepped, so a late tick never makes
         ' the hands drift.
-        S.Angle = CInt(System.DateTime.Now.Second) * 6
-        M.Angle = CInt(System.DateTime.Now.Minute) * 6
-        H.Angle = CInt(System.DateTime.Now.Hour) * 30 + CInt(System.DateTime.Now.Minute) * 0.5
+        S.Angle = System.DateTime.Now.Second * 6
+        M.Angle = System.DateTime.Now.Minute * 6
+        H.Angle = System.DateTime.Now.Hour * 30 + System.DateTime.Now.Minute * 0.5
     End Sub
     ''' <summary>
     ''' Обновляем

@@ -91,7 +91,7 @@ Public Class Flyout
     Function Rand(ByVal Low As Long, ByVal High As Long) As Long
         ' Rnd is in [0, 1), so the result lies in Low..High inclusive. Rand(1, 3) matches the
         ' three pictures per season.
-        Rand = CLng(Int((High - Low + 1) * Rnd())) + CSng(Low)
+        Rand = CLng(Int((High - Low + 1) * Rnd())) + Low
     End Function
 
     Private Sub Timer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer.Tick
@@ -107,9 +107,8 @@ Public Class Flyout
         Calendar.Children.Clear()
         ' Must match the comparison in Timer_Tick and Flyout_IsVisibleChanged.
         CalHeader.Text = DateTime.Now.ToString("MMMM") & " " & DateTime.Now.Year
-        Dim Day As New TextBlock
+        Dim Day As TextBlock
         For i As Integer = 1 To 7
-            Day = Nothing
             Day = New TextBlock
             Day.VerticalAlignment = Windows.VerticalAlignment.Center
             Day.HorizontalAlignment = Windows.HorizontalAlignment.Center
@@ -123,7 +122,6 @@ Public Class Flyout
         ' 30-day month with 2 cells gives 29, 30. January borrows December, which always has 31
         ' days.
         For i As Integer = GetFirstDayOfMonth() - 1 To 0 Step -1
-            Day = Nothing
             Day = New TextBlock
             Day.VerticalAlignment = Windows.VerticalAlignment.Center
             Day.HorizontalAlignment = Windows.HorizontalAlignment.Center
@@ -136,7 +134,6 @@ Public Class Flyout
             Calendar.Children.Add(Day)
         Next
         For i As Integer = 1 To DateTime.DaysInMonth(DateTime.Now.Year, DateTime.Now.Month)
-            Day = Nothing
             Day = New TextBlock
             Day.VerticalAlignment = Windows.VerticalAlignment.Center
             Day.HorizontalAlignment = Windows.HorizontalAlignment.Center
@@ -148,7 +145,6 @@ Public Class Flyout
         ' The grid is 7×7: one header row plus 42 day cells. Leading cells plus the month never
         ' exceed 45, so the remaining cells are numbered from 1 for the next month.
         For i As Integer = 1 To 49 - Calendar.Children.Count
-            Day = Nothing
             Day = New TextBlock
             Day.VerticalAlignment = Windows.VerticalAlignment.Center
             Day.HorizontalAlignment = Windows.HorizontalAlignment.Center
