@@ -15,10 +15,10 @@ Public Class Indicator
         Set(ByVal value As Boolean)
             ' Each set starts a 150 ms fade; with no From it begins at the current opacity,
             ' replacing any running fade.
-            Dim DblAnimU As New DoubleAnimation
-            If value Then DblAnimU.To = 1 Else DblAnimU.To = 0
-            DblAnimU.Duration = TimeSpan.FromMilliseconds(150)
-            Rectangle3.BeginAnimation(UIElement.OpacityProperty, DblAnimU)
+            Dim Fade As New DoubleAnimation
+            If value Then Fade.To = 1 Else Fade.To = 0
+            Fade.Duration = TimeSpan.FromMilliseconds(150)
+            Light.BeginAnimation(UIElement.OpacityProperty, Fade)
             IsLocked = value
         End Set
 

@@ -20,9 +20,9 @@ Public Class Main
 
     Public Function Load() As UserControl
         ' Set the lights now, not after the first 100 ms tick.
-        Ind1.Locked = Keyboard.IsKeyToggled(Key.NumLock)
-        Ind2.Locked = Keyboard.IsKeyToggled(Key.CapsLock)
-        Ind3.Locked = Keyboard.IsKeyToggled(Key.Scroll)
+        NumLockIndicator.Locked = Keyboard.IsKeyToggled(Key.NumLock)
+        CapsLockIndicator.Locked = Keyboard.IsKeyToggled(Key.CapsLock)
+        ScrollLockIndicator.Locked = Keyboard.IsKeyToggled(Key.Scroll)
         Timer = New DispatcherTimer()
         ' Ticks run on this UI thread, so each sets the lights directly.
         Timer.Interval = TimeSpan.FromMilliseconds(100)
@@ -31,9 +31,9 @@ Public Class Main
     End Function
 
     Private Sub Timer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer.Tick
-        Ind1.Locked = Keyboard.IsKeyToggled(Key.NumLock)
-        Ind2.Locked = Keyboard.IsKeyToggled(Key.CapsLock)
-        Ind3.Locked = Keyboard.IsKeyToggled(Key.Scroll)
+        NumLockIndicator.Locked = Keyboard.IsKeyToggled(Key.NumLock)
+        CapsLockIndicator.Locked = Keyboard.IsKeyToggled(Key.CapsLock)
+        ScrollLockIndicator.Locked = Keyboard.IsKeyToggled(Key.Scroll)
     End Sub
 
     ' The timer runs only while the tile is on screen, so a removed tile is not kept ticking.
