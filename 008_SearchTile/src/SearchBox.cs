@@ -27,7 +27,7 @@ namespace SearchTile
         TextBox search;
 
         DataSet data;
-        DispatcherTimer dt;
+        DispatcherTimer timer;
         OleDbDataAdapter oleda;
         Grid results;
 
@@ -38,9 +38,9 @@ namespace SearchTile
 
             VerticalAlignment = System.Windows.VerticalAlignment.Center;
             oleda = new OleDbDataAdapter();
-            dt = new DispatcherTimer();
-            dt.Interval = TimeSpan.FromMilliseconds(450);
-            dt.Tick += new EventHandler(SearchBox__TextChanged);
+            timer = new DispatcherTimer();
+            timer.Interval = TimeSpan.FromMilliseconds(450);
+            timer.Tick += new EventHandler(timer_Tick);
 
             // The connection stays open for the life of the control and is closed only on
             // Unloaded.
@@ -109,7 +109,7 @@ namespace SearchTile
         /// </summary>
         void search_GotFocus(object sender, RoutedEventArgs e)
         {
-            if ((TextBox)sender == search)
+            if (sender == search)
                 if (search.Text == defaultTxt)
                     search.Text = "";
         }
@@ -127,8 +127,8 @@ namespace SearchTile
         /// </summary>
         void SearchBox_TextChanged(object sender, EventArgs e)
         {
-            dt.Stop();
-            dt.Start();
+            timer.Stop();
+            timer.Start();
            
         }
 
@@ -138,9 +138,9 @@ namespace SearchTile
         /// Fired by the timer, so the query runs only after typing has paused for a full interval;
         /// stopping the timer first makes it a one-shot until the next keystroke.
         /// </summary>
-        void SearchBox__TextChanged(object sender, EventArgs e)
+        void timer_Tick(object sender, EventArgs e)
         {
-            dt.Stop();
+            timer.Stop();
             // The placeholder items added in the constructor are removed here too, so the grid
             // holds only real results after the first search.
             results.Children.Clear();
@@ -220,8 +220,8 @@ namespace SearchTile
                 text = new TextBlock();
                 text.Foreground = Brushes.White;
                 this.Orientation = Orientation.Horizontal;
-                icon.Height = 16;
-                icon.Width = 16;
+                icon.Height = imageSize;
+                icon.Width = imageSize;
                 text.Margin = new Thickness(4, 0, 0, 0);
                 Children.Add(icon);
                 Children.Add(text);
