@@ -61,8 +61,8 @@ Public Class Main
         ' Options must exist before the settings are read into it; UnLoad and GetOptions also rely
         ' on Load having run.
         Options = New Options(Me)
-        LogOffButton.ForeColor = New SolidColorBrush(Color.FromRgb(255, 255, 0))
-        LogOffButton.Image = New BitmapImage(New Uri("/UserTile;component/Resources/SleepIcon.png", UriKind.Relative))
+        SleepButton.ForeColor = New SolidColorBrush(Color.FromRgb(255, 255, 0))
+        SleepButton.Image = New BitmapImage(New Uri("/UserTile;component/Resources/SleepIcon.png", UriKind.Relative))
         RestartButton.ForeColor = New SolidColorBrush(Color.FromRgb(0, 255, 0))
         RestartButton.Image = New BitmapImage(New Uri("/UserTile;component/Resources/RebootIcon.png", UriKind.Relative))
         ShutdownButton.ForeColor = New SolidColorBrush(Color.FromRgb(255, 0, 0))
@@ -123,7 +123,7 @@ Public Class Main
     Private Sub UserPicGrid_MouseLeftButtonUp(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles UserPicGrid.MouseLeftButtonUp
         If Not String.IsNullOrEmpty(Options.Folder.Text) Then ShellExecute(0, "open", Options.Folder.Text, Nothing, Nothing, 1) Else ShellExecute(0, "open", IO.Directory.GetParent(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)).FullName, Nothing, Nothing, 1)
     End Sub
-    Private Sub LogOffButton_MouseLeftButtonUp(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles LogOffButton.MouseLeftButtonUp
+    Private Sub SleepButton_MouseLeftButtonUp(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles SleepButton.MouseLeftButtonUp
         ' Show command 0 keeps the rundll32 window hidden.
         ShellExecute(0, "open", Environment.GetFolderPath(Environment.SpecialFolder.System) + "\rundll32.exe", "PowrProf.dll, SetSuspendState", Nothing, 0)
     End Sub

@@ -1,5 +1,4 @@
 Imports System.Windows.Media.Imaging
-Imports Tile.Tile
 
 Public Class Options
     Private par As Main
