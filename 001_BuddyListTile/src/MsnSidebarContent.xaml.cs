@@ -93,8 +93,7 @@ namespace BuddyListTile
         }
         private void BeginConversation(IMessengerContact contact)
         {
-            IMessengerConversationWnd widget = this.msn.InstantMessage(contact) as IMessengerConversationWnd;
-            IMessengerWindow window = widget as IMessengerWindow;
+            IMessengerWindow window = this.msn.InstantMessage(contact) as IMessengerWindow;
             window.Show();
         }
         private void OnSignInButtonClick(object sender, MouseButtonEventArgs e)

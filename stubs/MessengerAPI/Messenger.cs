@@ -44,10 +44,6 @@ namespace MessengerAPI
         void Show();
     }
 
-    public interface IMessengerConversationWnd
-    {
-    }
-
     public class MessengerClass
     {
         private static MISTATUS myStatus = MISTATUS.MISTATUS_OFFLINE;
@@ -130,7 +126,7 @@ namespace MessengerAPI
     /// <summary>
     /// A conversation with one contact.
     /// </summary>
-    public class ConversationWindow : MessengerWindow, IMessengerConversationWnd
+    public class ConversationWindow : MessengerWindow
     {
         public ConversationWindow(IMessengerContact contact)
         {
