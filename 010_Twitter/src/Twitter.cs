@@ -61,7 +61,7 @@ namespace Twitter {
             // above zero. A running timer is restarted, so the new interval counts from now; before
             // sign-in it stays stopped.
             if (Int32.TryParse(options.UpdateTimeTextBox.Text, out a) && a > 0) {
-                timer.Interval = TimeSpan.FromSeconds((double)a);
+                timer.Interval = TimeSpan.FromSeconds(a);
                 if (timer.IsEnabled) {
                     timer.Stop();
                     timer.Start();
